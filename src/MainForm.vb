@@ -25,11 +25,11 @@ Public Class MainForm
 
     Private Sub Form1_Load(sender As Object, e As EventArgs) Handles MyBase.Load
 
-        ' CodeBase is a file URI, so the directory comes back as "file:\..."; passing it through
-        ' Uri and LocalPath turns it into a plain Windows path for adb.exe.
-        Dim strExePath As String = Path.GetDirectoryName(Assembly.GetExecutingAssembly().CodeBase)
-        Dim uriExePath As Uri = New Uri(strExePath)
-        Dim strADBPath As String = uriExePath.LocalPath + "\adb\platform-tools\adb.exe"
+        ' CodeBase is a file URI; Uri's LocalPath turns it into a plain path before the folder is
+        ' taken, on Windows and under Mono alike.
+        Dim uriExePath As Uri = New Uri(Assembly.GetExecutingAssembly().CodeBase)
+        Dim strExePath As String = Path.GetDirectoryName(uriExePath.LocalPath)
+        Dim strADBPath As String = strExePath + "\adb\platform-tools\adb.exe"
 
         'Start the ADB server with the version that is included with the app
         Dim result As StartServerResult = server.StartServer(strADBPath, False)
