@@ -47,6 +47,7 @@ Public Class ReadFromAndroid
         While (True)
             If client.Connected = False Then
                 client.Close()
+                state.facePose.command = 0
                 state.facePose.state = 0
                 state.strStateText = "Connection closed, waiting to re-connect"
                 worker.ReportProgress(0, state)
@@ -84,7 +85,7 @@ Public Class ReadFromAndroid
 
                 End While
                 If state.facePose.command = 900 Then
-                    client.Close()
+                    client.Client.Close()
                     number = 0
                     state.facePose.state = 0
                 End If
