@@ -33,13 +33,19 @@ Public Class JobTests
     End Sub
 
     ''' <summary>
-    ''' Starts the form's worker as Start does, against a port of the test's; with a listener, returns its
-    ''' connection, which plays FacePoseApp.
+    ''' Starts the form's worker as Start does, on the UI thread's synchronization context, against a port of the test's.
+    ''' </summary>
+    Private Shared Sub StartWorker(form As DUT4FPA.MainForm, port As Integer)
+        SynchronizationContext.SetSynchronizationContext(New WindowsFormsSynchronizationContext())
+        form.bwReadFromAndroid.RunWorkerAsync(New DUT4FPA.ReadFromAndroid With {.portnumber = port})
+    End Sub
+
+    ''' <summary>
+    ''' Starts the worker against the listener and returns its connection, which plays FacePoseApp.
     ''' </summary>
     Private Shared Function StartReceiving(form As DUT4FPA.MainForm, listener As TcpListener) As TcpClient
-        SynchronizationContext.SetSynchronizationContext(New WindowsFormsSynchronizationContext())
         listener.Start()
-        form.bwReadFromAndroid.RunWorkerAsync(New DUT4FPA.ReadFromAndroid With {.portnumber = CType(listener.LocalEndpoint, IPEndPoint).Port})
+        StartWorker(form, CType(listener.LocalEndpoint, IPEndPoint).Port)
         Dim phone As TcpClient = listener.AcceptTcpClient()
         phone.ReceiveTimeout = 5000
         Return phone
@@ -151,8 +157,7 @@ Public Class JobTests
         listener.Start()
         listener.Stop()
         Using form As New DUT4FPA.MainForm()
-            SynchronizationContext.SetSynchronizationContext(New WindowsFormsSynchronizationContext())
-            form.bwReadFromAndroid.RunWorkerAsync(New DUT4FPA.ReadFromAndroid With {.portnumber = CType(listener.LocalEndpoint, IPEndPoint).Port})
+            StartWorker(form, CType(listener.LocalEndpoint, IPEndPoint).Port)
             WaitFor(Function() form.lblMainWindowStatus.Text.StartsWith("Error: "), 5)
         End Using
     End Sub
