@@ -116,14 +116,14 @@ Public Class MainForm
         ' CancelAsync only requests a stop; the buttons are reset again when RunWorkerCompleted
         ' fires.
         bwReadFromAndroid.CancelAsync()
-        btnStart.Enabled = True
+        btnStart.Enabled = Not bwReadFromAndroid.IsBusy
         btnStop.Enabled = False
 
     End Sub
 
     ''' <summary>
     ''' This may run off the UI thread, so controls are touched only through ThreadHelperClass.
-    ''' Start is enabled only while at least one device is listed.
+    ''' Start is enabled only while at least one device is listed and no reading runs.
     ''' </summary>
     Sub OnDeviceConnected(sender As Object, e As DeviceDataEventArgs)
 
@@ -131,7 +131,7 @@ Public Class MainForm
         Call ThreadHelperClass.SetDatagrid(Me, dgConnectedAndroids, dtReturnTable)
 
         If dtReturnTable.Rows.Count > 0 Then
-            Call ThreadHelperClass.SetEnabled(Me, btnStart, True)
+            Call ThreadHelperClass.SetEnabled(Me, btnStart, Not bwReadFromAndroid.IsBusy)
         Else
             Call ThreadHelperClass.SetEnabled(Me, btnStart, False)
         End If
@@ -211,7 +211,7 @@ Public Class MainForm
         Try
             lstDevice = AdbClient.Instance.GetDevices()
         Catch ex As Exception
-            lblMainWindowStatus.Text = "Error getting device-list: " & ex.Message
+            Call ThreadHelperClass.SetText(Me, lblMainWindowStatus, "Error getting device-list: " & ex.Message)
             Return dtReturnTable
         End Try
 
@@ -252,11 +252,11 @@ Public Class MainForm
         'Enable/Disable Start/Stop buttons
 
         If dgConnectedAndroids.CurrentRow Is Nothing = False Then
-            btnStart.Enabled = True
-            btnStop.Enabled = False
+            btnStart.Enabled = Not bwReadFromAndroid.IsBusy
+            btnStop.Enabled = bwReadFromAndroid.IsBusy
         Else
             btnStart.Enabled = False
-            btnStop.Enabled = False
+            btnStop.Enabled = bwReadFromAndroid.IsBusy
         End If
 
     End Sub

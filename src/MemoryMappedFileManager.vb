@@ -30,6 +30,7 @@ Public Class MemoryMappedFileManager
         Dim sw As New StreamWriter(mms)
         sw.Write(serialisedAppDetails + padding)
         sw.Flush()
+        sw.Dispose()
         Return mmf
 
     End Function
@@ -38,6 +39,8 @@ Public Class MemoryMappedFileManager
         Dim mms As MemoryMappedViewStream = mmf.CreateViewStream
         Dim sr As StreamReader = New StreamReader(mms)
         Dim jsonMMFout As String = sr.ReadToEnd
+        sr.Dispose()
+        mmf.Dispose()
         Return Replace(jsonMMFout, vbNullChar, "")
     End Function
 

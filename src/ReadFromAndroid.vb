@@ -60,10 +60,13 @@ Public Class ReadFromAndroid
                 state.strStateText = "Re-connecting to port: " & portnumber
                 worker.ReportProgress(0, state)
 
-                ' re-establish connection
+                ' re-establish connection; while nothing answers, the next pass waits and tries again
                 client = New TcpClient()
-                client.Connect("127.0.0.1", portnumber)
-                networkStream = New NetworkStream(client.Client, FileAccess.ReadWrite)
+                Try
+                    client.Connect("127.0.0.1", portnumber)
+                    networkStream = New NetworkStream(client.Client, FileAccess.ReadWrite)
+                Catch ex As SocketException
+                End Try
             Else
                 Thread.Sleep(10)
                 ReceivedBytes = 0
@@ -111,6 +114,10 @@ Public Class ReadFromAndroid
                         state.strStateText = "Connection lost"
                         worker.ReportProgress(0, state)
                         client.Close()
+                        mmView.Dispose()
+                        mmViewState.Dispose()
+                        MMF.Dispose()
+                        MMFState.Dispose()
                         e.Cancel = True
 
                         Exit While

@@ -92,7 +92,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub DeviceMonitorAndRefreshListTheDeviceThroughAdb()
+    Public Sub DeviceListedThroughAdbIsStartedAndStoppedByTheButtons()
         Dim phone As Process = Process.Start(New ProcessStartInfo(Path.Combine(OutputFolder, "FacePoseDevice.exe"), "5555 TestPhone") With {.UseShellExecute = False, .RedirectStandardInput = True, .RedirectStandardOutput = True})
         Try
             phone.StandardOutput.ReadLine()
@@ -101,6 +101,18 @@ Public Class JobTests
                 WaitFor(Function() form.lblMainWindowStatus.Text = "ADB Monitor found: 1 Android device(s)" AndAlso form.dgConnectedAndroids.Rows(0).Cells("State").Value = "Online", 10)
                 Dim row As DataRow = form.FillConnectedAndroidTable().Rows(0)
                 Assert.Equal({"1", "facepose", "TestPhone", "emulator-5554", "Online"}, row.ItemArray.Select(Function(v) v.ToString()))
+
+                SynchronizationContext.SetSynchronizationContext(New WindowsFormsSynchronizationContext())
+                form.btnStart.PerformClick()
+                phone.StandardInput.WriteLine("0 1 7 0 0 0 0 0 0")
+                WaitFor(Function() form.txtFrameNumber.Text = "7", 10)
+                ' Refreshing the list while reading keeps Stop, and not Start, enabled.
+                form.btnRefreshAndroidList.PerformClick()
+                Assert.True(form.btnStop.Enabled AndAlso Not form.btnStart.Enabled)
+                ' Start stays disabled until the worker has finished cancelling.
+                form.btnStop.PerformClick()
+                Assert.False(form.btnStart.Enabled)
+                WaitFor(Function() form.lblMainWindowStatus.Text = "Reading from FacePoseApp canceled." AndAlso form.btnStart.Enabled, 5)
             End Using
         Finally
             KillAdbServer()
@@ -141,6 +153,15 @@ Public Class JobTests
             SendPacket(phone, 900, 1)
             WaitFor(Function() form.lblMainWindowStatus.Text = "Connection closed, waiting to re-connect", 5)
             Assert.Equal(0, phone.GetStream().Read(New Byte(9) {}, 0, 10))
+            ' Nothing answers at the first try to reconnect: the worker waits and tries again.
+            Dim port As Integer = CType(listener.LocalEndpoint, IPEndPoint).Port
+            phone.Close()
+            listener.Stop()
+            Dim afterFirstTry As Date = Date.Now.AddSeconds(6.5)
+            WaitFor(Function() Date.Now > afterFirstTry, 8)
+            Assert.Equal("Connection closed, waiting to re-connect", form.lblMainWindowStatus.Text)
+            listener = New TcpListener(IPAddress.Loopback, port)
+            listener.Start()
             Using again As TcpClient = listener.AcceptTcpClient()
                 SendPacket(again, 0, 2, 43, 0F, 0F, 0F, 0F, 0F, 0F)
                 WaitFor(Function() form.txtFrameNumber.Text = "43" AndAlso form.lblMainWindowStatus.Text = "Receiving data from FacePoseApp (state = 2)", 5)
