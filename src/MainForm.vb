@@ -69,7 +69,7 @@ Public Class MainForm
         Dim dtReturnTable As System.Data.DataTable = FillConnectedAndroidTable()
 
         Call ThreadHelperClass.SetDatagrid(Me, dgConnectedAndroids, dtReturnTable)
-        lblMainWindowStatus.Text = "ADB Monitor found: " & CType(dtReturnTable.Rows.Count, String) & " Android device(s)"
+        lblMainWindowStatus.Text = "ADB Monitor found: " & dtReturnTable.Rows.Count & " Android device(s)"
 
     End Sub
 
@@ -81,7 +81,7 @@ Public Class MainForm
 
         Dim devices As List(Of DeviceData) = AdbClient.Instance.GetDevices()
 
-        If dgConnectedAndroids.CurrentRow Is Nothing = True Or devices.Count = 0 Then
+        If dgConnectedAndroids.CurrentRow Is Nothing Or devices.Count = 0 Then
             'No android product connected
             Exit Sub
         End If
@@ -136,7 +136,7 @@ Public Class MainForm
             Call ThreadHelperClass.SetEnabled(Me, btnStart, False)
         End If
 
-        Call ThreadHelperClass.SetText(Me, lblMainWindowStatus, "ADB Monitor found: " & CType(dtReturnTable.Rows.Count, String) & " Android device(s)")
+        Call ThreadHelperClass.SetText(Me, lblMainWindowStatus, "ADB Monitor found: " & dtReturnTable.Rows.Count & " Android device(s)")
 
     End Sub
 
@@ -251,7 +251,7 @@ Public Class MainForm
 
         'Enable/Disable Start/Stop buttons
 
-        If dgConnectedAndroids.CurrentRow Is Nothing = False Then
+        If dgConnectedAndroids.CurrentRow IsNot Nothing Then
             btnStart.Enabled = Not bwReadFromAndroid.IsBusy
             btnStop.Enabled = bwReadFromAndroid.IsBusy
         Else
