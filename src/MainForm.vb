@@ -12,9 +12,6 @@ Public Class MainForm
     Dim ttfLight As Font
 
     Const dataArraySize As Integer = 100
-    ''' <summary>
-    ''' Also used as the 1000 ms startup wait in Form1_Load.
-    ''' </summary>
     Const streamBufferSize As Integer = 1000
     Const numberOfLoops As Integer = 10000
     ''' <summary>
@@ -49,7 +46,7 @@ Public Class MainForm
         End If
 
         ' Wait 1 seconds, allow all events to be processed
-        System.Threading.Thread.Sleep(streamBufferSize)
+        System.Threading.Thread.Sleep(1000)
 
         ' "7071" is used when no port has been saved yet.
         Dim PortNumberFromSettingFile As String = GetSetting("ReadFromAndroid", "Global", "PortNumber", "7071")
