@@ -12,14 +12,12 @@ Public Class MemoryMappedFileManager
         mmfs.AddAccessRule(New AccessRule(Of MemoryMappedFileRights)(New SecurityIdentifier(WellKnownSidType.WorldSid, Nothing), _
         MemoryMappedFileRights.FullControl, Security.AccessControl.AccessControlType.Allow))
         Try
-            Dim mmf As MemoryMappedFile = MemoryMappedFile.OpenExisting(name)
-            Return mmf
+            Return MemoryMappedFile.OpenExisting(name)
         Catch ex As System.IO.FileNotFoundException
 
         End Try
-        Dim mmf2 As MemoryMappedFile = MemoryMappedFile.CreateNew(name, size, MemoryMappedFileAccess.ReadWrite, MemoryMappedFileOptions.None, mmfs, _
+        Return MemoryMappedFile.CreateNew(name, size, MemoryMappedFileAccess.ReadWrite, MemoryMappedFileOptions.None, mmfs, _
                                                                  HandleInheritability.Inheritable)
-        Return mmf2
 
 
     End Function

@@ -203,8 +203,7 @@ Public Class ReadFromAndroid
         mmfs.AddAccessRule(New AccessRule(Of MemoryMappedFileRights)(New SecurityIdentifier(WellKnownSidType.WorldSid, Nothing), _
         MemoryMappedFileRights.FullControl, Security.AccessControl.AccessControlType.Allow))
 
-        Dim mmf As MemoryMappedFile = MemoryMappedFile.CreateOrOpen(name, size, MemoryMappedFileAccess.ReadWrite, MemoryMappedFileOptions.None, mmfs, HandleInheritability.Inheritable)
-        Return mmf
+        Return MemoryMappedFile.CreateOrOpen(name, size, MemoryMappedFileAccess.ReadWrite, MemoryMappedFileOptions.None, mmfs, HandleInheritability.Inheritable)
 
 
     End Function
