@@ -41,7 +41,7 @@ Public Class ReadFromAndroid
         Dim ReceivedBytes As UInt32 = 0
         Dim bff() As Byte
         ReDim bff(500)
-        Dim number As UInt32 = 0
+        Dim loopsSinceOK As UInt32 = 0
 
         networkStream.ReadTimeout = 250
         While (True)
@@ -89,7 +89,7 @@ Public Class ReadFromAndroid
                 End While
                 If state.facePose.command = 900 Then
                     client.Client.Close()
-                    number = 0
+                    loopsSinceOK = 0
                     state.facePose.state = 0
                 End If
 
@@ -102,9 +102,9 @@ Public Class ReadFromAndroid
                 For i As Int32 = 0 To state.strStateText.Length - 1
                     mmViewState.Write(4 + i, strStateText(i)) 'rest is string - c style for reading convenience
                 Next
-                number += 1
+                loopsSinceOK += 1
 
-                If number > 100 Then
+                If loopsSinceOK > 100 Then
                     Dim sendBytes As [Byte]()
                     sendBytes = Encoding.UTF8.GetBytes("OK" + vbCr)
                     Try
@@ -125,7 +125,7 @@ Public Class ReadFromAndroid
                         state.strStateText = "Connection lost"
                         worker.ReportProgress(0, state)
                     End Try
-                    number = 0
+                    loopsSinceOK = 0
                 End If
             End If
             worker.ReportProgress(0, state)
