@@ -7,7 +7,7 @@ Imports System.Threading
 
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
-Public Class JobTests
+Public Class ProgramTests
 
     Private Shared ReadOnly OutputFolder As String = AppDomain.CurrentDomain.BaseDirectory
 
