@@ -114,10 +114,6 @@ Public Class ReadFromAndroid
                         state.strStateText = "Connection lost"
                         worker.ReportProgress(0, state)
                         client.Close()
-                        mmView.Dispose()
-                        mmViewState.Dispose()
-                        MMF.Dispose()
-                        MMFState.Dispose()
                         e.Cancel = True
 
                         Exit While
@@ -139,15 +135,15 @@ Public Class ReadFromAndroid
                 Catch ex As Exception
 
                 End Try
-                mmView.Dispose()
-                mmViewState.Dispose()
-                MMF.Dispose()
-                MMFState.Dispose()
                 e.Cancel = True
                 Exit While
             End If
 
         End While
+        mmView.Dispose()
+        mmViewState.Dispose()
+        MMF.Dispose()
+        MMFState.Dispose()
 
     End Sub
     Private Function GetFacePoseFromBff(bff As Byte()) As FacePose
